@@ -62,7 +62,7 @@ Public Class Form1
     Const squareHorPadding As Integer = 2
     Const squareVertPadding As Integer = 6
     'Animals
-    Const fileNameRoot = "Resources\"
+    Const fileNameRoot = "Resources/"
     Const animalsFileName As String = "Animals.txt"
     Const deckFileName As String = "Deck.txt"
     'Levels
@@ -334,7 +334,7 @@ Public Class Form1
     ''' plus squares costing 50 and 120 gives 200. Upgrades add nothing, because getCost returns the
     ''' base cost.
     ''' </summary>
-    Private Function getAssets(ByVal playerID As String, ByVal theAmount As Double) As Double
+    Public Function getAssets(ByVal playerID As String, ByVal theAmount As Double) As Double
         'looks through each square to get amount of the player's cash assets
         For i = 0 To squareMax
             If board(i).getOwned() = playerID Then
