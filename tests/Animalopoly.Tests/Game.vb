@@ -45,8 +45,9 @@ Public Module Game
                 End If
                 If Replies.Count > 0 Then
                     Replies.Dequeue()(open)
-                ElseIf Not Press(open, "No") Then
-                    Press(open, "OK")
+                ElseIf Not (Press(open, "No") OrElse Press(open, "OK")) Then
+                    'A dialog that its reply left open is closed, so that the test fails, not hangs
+                    open.Close()
                 End If
                 Return
             End If
