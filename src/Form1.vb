@@ -155,8 +155,8 @@ Public Class Form1
         'If the square is higher than the completed lap square, remove 26 squares (to represent going around the board), 
         'and add £100 to the players pocket
         If playerSquare > squareMax Then
-            'Adds the money
-            currentPlayer.setMoney(currentPlayer.getMoney() + startSquareMoney)
+            'Adds the money, unless a deck fine has just put the player out
+            If currentPlayer.getInGame() <> inGameNo Then currentPlayer.setMoney(currentPlayer.getMoney() + startSquareMoney)
             ' This wraps the position onto 0..25 and adds £100 for passing start. For example,
             ' square 22 plus a roll of 6 gives 28, and 28 - 25 - 1 = 2.
             playerSquare = playerSquare - squareMax - 1
@@ -165,7 +165,7 @@ Public Class Form1
         'Updates display
         updateDisplay()
         'If the player lands on a miss a go square, the player can't move next go 
-        If playerSquare = squareMissATurn Then
+        If playerSquare = squareMissATurn And currentPlayer.getInGame() <> inGameNo Then
             ' Landing on the miss square only flags the player. makeMove does the skipping.
             missAGo(currentPlayer)
         ElseIf playerSquare <> squareStart And currentPlayer.getInGame() <> inGameNo Then
@@ -938,6 +938,8 @@ Public Class Form1
                 resized = New Bitmap(CInt(imageFile.Width * scale), CInt(imageFile.Height * scale))
                 Dim g As Graphics = Graphics.FromImage(resized)
                 g.DrawImage(imageFile, 0, 0, resized.Width, resized.Height)
+                g.Dispose()
+                imageFile.Dispose()
                 .Image = resized
                 'Center the top of the picture on the label
                 .ImageAlign = ContentAlignment.TopCenter

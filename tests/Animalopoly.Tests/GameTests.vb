@@ -225,6 +225,17 @@ Public Class GameTests
                  Assert.Equal(Form1.inGameNo, payer.getInGame())
                  Assert.Equal(Form1.unowned, Form1.board(3).getOwned())
                  Assert.Equal(Color.Black, SquareLabel(3).BackColor)
+                 'A double of 3s from square 7 draws a fine that puts the player out on Miss a Turn
+                 Dim deck As Array = Inside("deck")
+                 Dim fine As Integer = Enumerable.Range(0, 40).First(Function(i) deck(i).getAmount() < 0)
+                 Do
+                     Form1.currentPlayer = 0
+                     payer.setInGame("yes")
+                     payer.setPosition(7)
+                     SetInside("deckHeadPointer", fine)
+                     Form1.rollButton.PerformClick()
+                 Loop Until Dice().SequenceEqual({3, 3})
+                 Assert.Equal(Form1.inGameNo, payer.getInGame())
              End Sub)
     End Sub
 
