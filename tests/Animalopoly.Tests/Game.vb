@@ -15,16 +15,18 @@ Public Module Game
     Public ReadOnly Said As New List(Of String)
 
     Private Function StartProgram() As Global.Animalopoly.Form1
+        'Only the UI thread touches Windows Forms until its loop is idle: Mono's start is not safe
+        'against another thread's first use
+        Dim idle As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
                                  Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+                                 AddHandler Application.Idle, Sub() idle.Set()
                                  Global.Animalopoly.My.MyProject.Application.Run(New String() {})
                              End Sub)
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
         ui.Start()
-        While Application.OpenForms.Count = 0
-            Thread.Sleep(50)
-        End While
+        idle.WaitOne()
         'Lets the window settle where the program puts it
         Thread.Sleep(1000)
         Dim theForm As Global.Animalopoly.Form1 = Application.OpenForms(0)
