@@ -180,7 +180,7 @@ Public Class Form1
         Dim cardText = deck(currentCard).getTextToDisplay()
         'If at the end of the deck, back to the start, otherwise increase the deckHeadPointer
         If deckHeadPointer = maxCards Then
-            deckHeadPointer = 0
+            deckHeadPointer = minCards
         Else
             deckHeadPointer += 1
         End If
@@ -249,7 +249,7 @@ Public Class Form1
             End If
         End If
         'If it is owned by the player then do upgrade decision (if not purchased, and below level 3)
-        If board(currentPlayer.getPosition()).getOwned() = currentPlayer.getID() And board(currentPlayer.getPosition()).getCurrentLevel() < 3 And purchaseSuccess = False Then
+        If board(currentPlayer.getPosition()).getOwned() = currentPlayer.getID() And board(currentPlayer.getPosition()).getCurrentLevel() < animalMaxLevel And purchaseSuccess = False Then
             ' An upgrade costs the square's base cost at every level, and the cost does not change
             ' after upgrading. That is why charging after upgrade() gives the same amount as
             ' charging before it.
@@ -904,7 +904,7 @@ Public Class Form1
             'When the lablelEx is entered
             Public Sub infoBoxShow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
                 'Places information in the info box, of the animal name, cost, and fines at different levels
-                If Name <> "0" And Name <> "13" Then
+                If Name <> CStr(squareStart) And Name <> CStr(squareMissATurn) Then
                     Form1.infoBox.Show()
                     Form1.putInInfo(Name)
                 End If

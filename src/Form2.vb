@@ -19,14 +19,14 @@ Public Class Form2
     Const formWidth As Integer = 280
 
     Dim txtHeading As New TextBox()
-    Dim animals(25) As Label
-    Dim prices(25) As Label
+    Dim animals(Form1.squareMax) As Label
+    Dim prices(Form1.squareMax) As Label
     ''' <summary>
     ''' Indexed by dialog row, not by board square; positions maps each row back to its board index.
     ''' The 26 slots cover board squares 0 to 25.
     ''' </summary>
-    Public choices(25) As choiceBox
-    Dim positions(25) As Integer
+    Public choices(Form1.squareMax) As choiceBox
+    Dim positions(Form1.squareMax) As Integer
     Dim cashLabel As Label = New Label()
     Public cashAmount As Label = New Label()
     Dim owedLabel As Label = New Label()
@@ -51,9 +51,9 @@ Public Class Form2
     Private cashPaid As Double = cash
 
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Text = "Visiting fee"
+        Me.Text = Form1.owesTitle
         do_txtHeading()
-        For ctr As Integer = 0 To 25
+        For ctr As Integer = Form1.squareMin To Form1.squareMax
             If Form1.board(ctr).getOwned() = Form1.players(Form1.currentPlayer).getID() Then
                 animals(theCounter) = New Label
 
@@ -262,7 +262,7 @@ Public Class Form2
             ' amount reads 0, so Pay is still enabled.
             If amountOwed - animalsCost - Form2.cashPaid < 0 Then
                 amountOverPaid = 0
-                Form2.overpaidLabel.Text = "REVIEW " + UCase("Animals")
+                Form2.overpaidLabel.Text = "REVIEW " + UCase(Form1.thingPlural)
             Else
                 amountOverPaid = amountOwed - animalsCost - Form2.cashPaid
             End If

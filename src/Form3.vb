@@ -22,13 +22,13 @@ Public Class Form3
     Const formWidth As Integer = 280
 
     Dim txtHeading As New TextBox()
-    Dim animals(25) As Label
-    Dim prices(25) As Label
+    Dim animals(Form1.squareMax) As Label
+    Dim prices(Form1.squareMax) As Label
     ''' <summary>
     ''' Row-indexed; positions maps each row back to one of board squares 0 to 25.
     ''' </summary>
-    Public choices(25) As choiceBox
-    Dim positions(25) As Integer
+    Public choices(Form1.squareMax) As choiceBox
+    Dim positions(Form1.squareMax) As Integer
     Dim cashLabel As Label = New Label()
     Public cashAmount As Label = New Label()
     Dim owedLabel As Label = New Label()
@@ -48,9 +48,9 @@ Public Class Form3
     Private cashPaid As Double = cash
 
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Me.Text = "Deck fine"
+        Me.Text = Form1.deckFineTitle
         do_txtHeading()
-        For ctr As Integer = 0 To 25
+        For ctr As Integer = Form1.squareMin To Form1.squareMax
             If Form1.board(ctr).getOwned() = Form1.players(Form1.currentPlayer).getID() Then
                 animals(theCounter) = New Label
 
@@ -72,7 +72,7 @@ Public Class Form3
                 With prices(theCounter)
                     .Left = hOffset + 11 * hOffset
                     .Top = titleBarHeight + vOffset * 3 + theCounter * pricesLabelHeight
-                    .Width = 50
+                    .Width = pricesLabelWidth
                     .Height = pricesLabelHeight
                     .TextAlign = ContentAlignment.MiddleLeft
                     .Text = "£" + Format(Form1.board(ctr).getCost(), "0.00")
@@ -111,7 +111,7 @@ Public Class Form3
         With cashAmount
             .Left = hOffset + 11 * hOffset
             .Top = titleBarHeight + vOffset * 3 + theCounter * pricesLabelHeight
-            .Width = 50
+            .Width = pricesLabelWidth
             .Height = pricesLabelHeight
             .TextAlign = ContentAlignment.MiddleLeft
             .Text = "£" + Format(Form1.players(Form1.currentPlayer).getMoney(), "0.00")
@@ -133,7 +133,7 @@ Public Class Form3
         With owedAmount
             .Left = hOffset + 11 * hOffset
             .Top = titleBarHeight + vOffset * 3 + (theCounter + 1) * pricesLabelHeight
-            .Width = 50
+            .Width = pricesLabelWidth
             .Height = pricesLabelHeight
             .TextAlign = ContentAlignment.MiddleLeft
             ' Initially the part of the fine that cash cannot cover: a fine of 100 with 30 in hand
@@ -200,7 +200,7 @@ Public Class Form3
         For counter As Integer = 0 To theCounter
             If choices(counter).CheckState() = CheckState.Checked Then
                 ' Freed animals lose owner, level and colour and become unowned squares.
-                Form1.board(positions(counter)).setowned("free")
+                Form1.board(positions(counter)).setowned(Form1.unowned)
                 Form1.board(positions(counter)).resetLevel()
                 Form1.board(positions(counter)).setColour(Form1.unownedColour)
             End If
@@ -245,7 +245,7 @@ Public Class Form3
             ' Pay is enabled.
             If amountOwed - animalsCost - Form3.cashPaid < 0 Then
                 amountOverPaid = 0
-                Form3.overpaidLabel.Text = "REVIEW " + UCase("Animals")
+                Form3.overpaidLabel.Text = "REVIEW " + UCase(Form1.thingPlural)
             Else
                 amountOverPaid = amountOwed - animalsCost - Form3.cashPaid
             End If
