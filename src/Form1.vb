@@ -176,8 +176,7 @@ Public Class Form1
     End Function
     Private Function pickDeck(ByVal currentPlayer As Player)
         'Returns the card picked from the deck, and if the end of the deck is reached, resets the deck head pointer
-        Dim currentCard As Integer = deckHeadPointer
-        Dim cardText = deck(currentCard).getTextToDisplay()
+        Dim cardText = deck(deckHeadPointer).getTextToDisplay()
         'If at the end of the deck, back to the start, otherwise increase the deckHeadPointer
         If deckHeadPointer = maxCards Then
             deckHeadPointer = minCards
@@ -893,11 +892,11 @@ Public Class Form1
         Private Property currentLevel As Integer = animalMinLevel
         Private ReadOnly Property cost As Integer
         'An instance variable that stores a reference to the control array element of the animal
-        Private Property imageLink As New Form1.animal.LabelEX
+        Private Property imageLink As New LabelEX
         ''' <summary>
         ''' This holds four fines, one per level from 0 to 3.
         ''' </summary>
-        Private ReadOnly Property levelStop As Array = Array.CreateInstance(GetType(Double), 4)
+        Private ReadOnly Property levelStop As Double() = New Double(animalMaxLevel) {}
         Private Property setSquare As Integer
         Private Property owned As String = Form1.unowned
         Private Class LabelEX : Inherits Label
@@ -926,8 +925,8 @@ Public Class Form1
                 Dim imageFile As Bitmap = CType(Image.FromFile(theImageSource), Bitmap)
                 ' The scale is the smaller of the width and height ratios, which keeps the aspect
                 ' ratio. A 140 by 100 image gives 0.5 and 0.7, so it is drawn at 70 by 50.
-                Dim scaleXCalc As Double = CType(.Width / imageFile.Width, Double)
-                Dim scaleYCalc As Double = CType(.Height / imageFile.Height, Double)
+                Dim scaleXCalc As Double = .Width / imageFile.Width
+                Dim scaleYCalc As Double = .Height / imageFile.Height
                 Dim scale As Double
                 If scaleYCalc < scaleXCalc Then
                     scale = scaleYCalc
