@@ -4,7 +4,7 @@ Public Class Form1
     ''' <summary>
     ''' This is added to every Top so the board sits below the menu strip.
     ''' </summary>
-    Const menuWidth As Integer = 24
+    Const menuHeight As Integer = 24
 #End Region
 #Region "TextExactMatchConstants"
     'Title
@@ -415,27 +415,27 @@ Public Class Form1
             'Draws animals horizontally
             If i < squaresAcross Then
                 ' Squares 0 to 7 form the top row, with x = 10 + i * 70 and y = 34.
-                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + (i * squareWidth)), (squareBaseVertOffset + menuWidth), squareStart + 1, i.ToString())
+                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + (i * squareWidth)), (squareBaseVertOffset + menuHeight), squareStart + 1, i.ToString())
             End If
             'Draws animals vertically, starting with square 8 below the last of the first row
             If i >= squaresAcross And i < (squaresAcross + squaresDown - 1) Then
                 ' Squares 8 to 13 run down the right column at x = 500, with y = 34 + (i - 7) *
                 ' 70. Square 13 lands on the bottom row at y = 454.
-                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + ((squaresAcross - 1) * squareWidth)), (squareBaseVertOffset + menuWidth) + ((i - squaresAcross + 1) * squareHeight), squareStart + 1, i.ToString())
+                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + ((squaresAcross - 1) * squareWidth)), (squareBaseVertOffset + menuHeight) + ((i - squaresAcross + 1) * squareHeight), squareStart + 1, i.ToString())
             End If
             'Draws animals horizontally, 7 from the end and going left
             If i >= (squaresAcross + squaresDown - 1) And i < (2 * squaresAcross + squaresDown - 2) Then
                 ' Squares 14 to 20 run left along the bottom row. The counter falls from 6 to 0,
                 ' giving x from 430 down to 10.
                 maxColSquares = maxColSquares - 1
-                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + (maxColSquares * squareWidth)), (squareBaseVertOffset + menuWidth + ((squaresDown - 1) * squareHeight)), squareStart + 1, i.ToString())
+                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset + (maxColSquares * squareWidth)), (squareBaseVertOffset + menuHeight + ((squaresDown - 1) * squareHeight)), squareStart + 1, i.ToString())
             End If
             'Draws animals vertically, 6 from the end and going up
             If i >= (2 * squaresAcross + squaresDown - 2) Then
                 ' Squares 21 to 25 run up the left column. The counter falls from 5 to 1, giving y
                 ' from 384 up to 104, so square 25 sits just below square 0 and the loop closes.
                 maxRowSquares = maxRowSquares - 1
-                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset), (squareBaseVertOffset + menuWidth + (maxRowSquares * squareHeight)), squareStart + 1, i.ToString())
+                board(i) = New animal(theFile.ReadLine(), ((animalBaseValue) + (i * animalIncrementValue)), theImageSource, Me, (squareBaseHorOffset), (squareBaseVertOffset + menuHeight + (maxRowSquares * squareHeight)), squareStart + 1, i.ToString())
             End If
             'If not squareStart or missATurn then add (rent) text to it
             If i <> squareStart And i <> squareMissATurn Then
@@ -450,11 +450,11 @@ Public Class Form1
         Dim theDrawNumber As New Random()
         ' The array has 40 entries, indices 0 to 39. An entry becomes True once that deck slot is
         ' filled.
-        Dim zeroTo(maxCards) As Boolean
+        Dim cardDrawn(maxCards) As Boolean
 
-        'Initialises the zeroTo(maxCards) (corresponding to the number of the card) to false since the card have not been drawn
+        'Initialises the cardDrawn(maxCards) (corresponding to the number of the card) to false since the card have not been drawn
         For i = minCards To maxCards
-            zeroTo(i) = False
+            cardDrawn(i) = False
         Next
         'Declares and opens the deck text file
         Dim theFile As New IO.StreamReader(fileNameRoot + deckFileName)
@@ -469,12 +469,12 @@ Public Class Form1
             Dim needToDraw As Boolean = True
             ' This retries until it hits a free slot. The last card has a 1 in 40 chance per try.
             While needToDraw = True
-                'Draws the card number (index to zeroTo(maxCards)), using a random number
+                'Draws the card number (index to cardDrawn(maxCards)), using a random number
                 Dim cardNumberToDraw = theDrawNumber.Next(minCards, maxCards + 1)
                 'First of all check to see if it is as not drawn (as false)
-                If zeroTo(cardNumberToDraw) = False Then
-                    'The cards has not been drawn, so draws, indicated by true in the zeroTo(maxCards)
-                    zeroTo(cardNumberToDraw) = True
+                If cardDrawn(cardNumberToDraw) = False Then
+                    'The cards has not been drawn, so draws, indicated by true in the cardDrawn(maxCards)
+                    cardDrawn(cardNumberToDraw) = True
                     'In the deck put the deck info
                     deck(cardNumberToDraw) = New card(theFile.ReadLine(), CInt(theFile.ReadLine()))
                     needToDraw = False
@@ -490,7 +490,7 @@ Public Class Form1
             .BorderStyle = BorderStyle.Fixed3D
             'SKILL: 5.2 A property is used - the left, top, width, and height of the deck
             .Left = 2 * squareBaseHorOffset + squareWidth
-            .Top = 2 * squareBaseVertOffset + menuWidth + squareHeight
+            .Top = 2 * squareBaseVertOffset + menuHeight + squareHeight
             .Width = squareWidth * 2
             .Height = squareHeight * 2
             'SKILL: 7.7 Setting properties are used to change the appearance of the DECK
@@ -511,7 +511,7 @@ Public Class Form1
                 .Left = 2 * squareBaseHorOffset + 4 * squareWidth
                 ' Each player label is 35 pixels high, so the four labels stack into the 140-pixel
                 ' band starting at y = 114.
-                .Top = (2 * squareBaseVertOffset + menuWidth + squareHeight) + (squareHeight / 2 * i)
+                .Top = (2 * squareBaseVertOffset + menuHeight + squareHeight) + (squareHeight / 2 * i)
                 .Width = squareWidth * 2
                 .Height = squareHeight / 2
                 'SKILL: 7.7 Setting properties are used to change the appearance of the screen
@@ -556,7 +556,7 @@ Public Class Form1
             With lblDice(i) 'SKILL: 5.2 A property is used - the left, top, width, and height of the different lblDice names' display
                 .BorderStyle = BorderStyle.Fixed3D
                 .Left = 2 * squareBaseHorOffset + 5 * squareWidth + squareHeight / 2 * i
-                .Top = 3 * squareBaseVertOffset + menuWidth + 3 * squareHeight
+                .Top = 3 * squareBaseVertOffset + menuHeight + 3 * squareHeight
                 .Width = squareHeight / 2
                 .Height = squareHeight / 2
                 'SKILL: 7.7 Setting properties are used to change the appearance of the screen
@@ -570,7 +570,7 @@ Public Class Form1
         'Draws the roll button
         With rollButton 'SKILL: 5.12 The With statement forms a shortcut to reference the form button properties 
             .Left = 2 * squareBaseHorOffset + 4 * squareWidth
-            .Top = 3 * squareBaseVertOffset + menuWidth + 3 * squareHeight
+            .Top = 3 * squareBaseVertOffset + menuHeight + 3 * squareHeight
             .Width = squareHeight
             .Height = squareHeight / 2
             'SKILL: 7.7 Setting properties are used to change the appearance of the screen
@@ -584,7 +584,7 @@ Public Class Form1
         With logoBox
             'SKILL: 7.7 Setting properties are used to change the appearance of the screen
             .Left = 2 * squareBaseHorOffset + squareWidth
-            .Top = menuWidth + 4 * squareHeight
+            .Top = menuHeight + 4 * squareHeight
             .Width = 2 * squareWidth + squareBaseHorOffset
             .Height = 2 * squareHeight + squareBaseVertOffset
             .ImageLocation = (fileNameRoot + "GameImage.png")
@@ -598,7 +598,7 @@ Public Class Form1
             .BorderStyle = BorderStyle.Fixed3D
             'SKILL: 5.2 A property is used - the left, top, width, and height of the info box
             .Left = 2 * squareBaseHorOffset + 4 * squareWidth
-            .Top = menuWidth + 4 * squareHeight
+            .Top = menuHeight + 4 * squareHeight
             .Width = squareHeight * 2
             .Height = squareHeight * 2
             'SKILL: 7.7 Setting properties are used to change the appearance of the screen

@@ -234,7 +234,7 @@ Public Class Form2
 
         Private Sub choiceBox_CheckChanged() Handles MyBase.CheckStateChanged
             Dim amountOwed As Double = Form1.board(Form1.players(Form1.currentPlayer).getPosition()).getAmountToCharge
-            Dim amountOverPaid As Double = 0
+            Dim amountStillOwed As Double = 0
             Dim animalsCost As Double = 0
 
             Form2.btnFinish.Enabled = False
@@ -261,18 +261,18 @@ Public Class Form2
             ' Reached only when the animals alone exceed the fee. The warning shows, but the owed
             ' amount reads 0, so Pay is still enabled.
             If amountOwed - animalsCost - Form2.cashPaid < 0 Then
-                amountOverPaid = 0
+                amountStillOwed = 0
                 Form2.overpaidLabel.Text = "REVIEW " + UCase(Form1.thingPlural)
             Else
-                amountOverPaid = amountOwed - animalsCost - Form2.cashPaid
+                amountStillOwed = amountOwed - animalsCost - Form2.cashPaid
             End If
 
             Form2.cashLeft = Form2.cash - Form2.cashPaid
             Form2.cashAmount.Text = "£" + Format(Form2.cashPaid, "0.00")
-            Form2.owedAmount.Text = "£" + Format(amountOverPaid, "0.00")
+            Form2.owedAmount.Text = "£" + Format(amountStillOwed, "0.00")
 
             ' Pay is enabled only once nothing is owed.
-            If amountOverPaid = 0 Then
+            If amountStillOwed = 0 Then
                 Form2.btnFinish.Enabled = True
 
             End If

@@ -219,7 +219,7 @@ Public Class Form3
 
         Private Sub choiceBox_CheckChanged() Handles MyBase.CheckStateChanged
             Dim amountOwed As Double = Form1.fineAmountToPass
-            Dim amountOverPaid As Double = 0
+            Dim amountStillOwed As Double = 0
             Dim animalsCost As Double = 0
 
             Form3.btnFinish.Enabled = False
@@ -244,17 +244,17 @@ Public Class Form3
             ' Animals worth more than the fine show the warning, but the owed amount reads 0, so
             ' Pay is enabled.
             If amountOwed - animalsCost - Form3.cashPaid < 0 Then
-                amountOverPaid = 0
+                amountStillOwed = 0
                 Form3.overpaidLabel.Text = "REVIEW " + UCase(Form1.thingPlural)
             Else
-                amountOverPaid = amountOwed - animalsCost - Form3.cashPaid
+                amountStillOwed = amountOwed - animalsCost - Form3.cashPaid
             End If
 
             Form3.cashLeft = Form3.cash - Form3.cashPaid
             Form3.cashAmount.Text = "£" + Format(Form3.cashPaid, "0.00")
-            Form3.owedAmount.Text = "£" + Format(amountOverPaid, "0.00")
+            Form3.owedAmount.Text = "£" + Format(amountStillOwed, "0.00")
 
-            If amountOverPaid = 0 Then
+            If amountStillOwed = 0 Then
                 Form3.btnFinish.Enabled = True
 
             End If
